@@ -8,8 +8,7 @@ Module Dialog
 
     ' The data file with these lines first (the first value found wins), then the shipped settings.
     Sub WriteData(ParamArray lines As String())
-        File.WriteAllLines(DataFile, lines.Concat({"[Station]", "PLCControl=FALSE", "SetErrorFormFocusToOK=TRUE", "[Global]", "Language=ENG",
-            "EnableErrorLogFile=YES", "ErrorBeepSound=NO", "[Label]", "1200351=Copy"}))
+        File.WriteAllLines(DataFile, lines.Concat(File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Shipped.ini"))))
     End Sub
 
     ' Runs raise, which shows the dialog modally; once it is up, onOpen runs, and the dialog is then
