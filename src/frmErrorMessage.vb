@@ -48,9 +48,9 @@ Public Class frmErrorMessage
     ByVal dwFlags As Integer) As Integer
 
     ''' <summary>
-    ''' SND_ALIAS and SND_SYNC are combined into the dwFlags argument of PlaySound.
+    ''' SND_FILENAME and SND_SYNC are combined into the dwFlags argument of PlaySound.
     ''' </summary>
-    Private Const SND_ALIAS As Integer = &H10000
+    Private Const SND_FILENAME As Integer = &H20000
     Private Const SND_SYNC As Integer = &H1
 
     ''' <summary>
@@ -291,6 +291,8 @@ Public Class frmErrorMessage
     Private Sub frmErrorMessage_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' The detail log is cleared on close so the next error does not show stale details.
         FFApplication.GetDBContext.SetDetailErrorLogging = ""
+        ' However the dialog is closed, the next exception error shows it again.
+        isOpen = False
     End Sub
 
 #Region " RaiseError(...)"
@@ -516,6 +518,6 @@ Public Class frmErrorMessage
         ' SND_SYNC makes this call block until the sound finishes, so the dialog opens only after
         ' the beep ends. The three-argument call resolves to the winmm declaration, not back to
         ' this wrapper.
-        PlaySound(Path, 1, SND_ALIAS Or SND_SYNC)
+        PlaySound(Path, 1, SND_FILENAME Or SND_SYNC)
     End Sub
 End Class

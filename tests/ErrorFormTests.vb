@@ -48,6 +48,8 @@ Public Class ErrorFormTests
                  Assert.Equal("inner", Find(dialog, "lblErrorMsg").Text)
              End Sub)
         Assert.Equal("outer", shown)
+        ' Open closed it as the title bar's close box does, not with OK: the next error shows it again.
+        Assert.Equal("later", Open(dialog, Sub() dialog.RaiseError(New InvalidOperationException("later"))))
     End Sub
 
     <Fact>
