@@ -243,9 +243,8 @@ Public Class frmErrorMessage
                 txtDetails.SelectAll()
             End If
 
-            Dim data As Object = CType(txtDetails.SelectedText, Object)
             ' True keeps the text on the clipboard after the application exits.
-            Clipboard.SetDataObject(data, True)
+            Clipboard.SetDataObject(txtDetails.SelectedText, True)
         Catch ex As FFException
             RaiseError(ex)
         Catch ex As Exception
