@@ -429,7 +429,7 @@ Public Class frmErrorMessage
                     ' Controls with the Window color keep it, and the recursion does not descend
                     ' into them.
                     If Not (oSubControl.BackColor.ToString = "Color [Window]") Then
-                        oSubControl.BackColor = System.Drawing.Color.FromArgb(CType(CType(236, Byte), Integer), CType(CType(233, Byte), Integer), CType(CType(216, Byte), Integer))
+                        oSubControl.BackColor = System.Drawing.Color.FromArgb(236, 233, 216)
                         SetBackColor(oSubControl)
                     End If
                 Catch ex As Exception
