@@ -80,22 +80,22 @@ Public NotInheritable Class ErrorMessageFormLoader
                 'Config data.  If its not there then use the default.
 
                 Dim iffErrorMsgFormName As String
-                Dim iffErrorMsgForm As String
+                Dim iffErrorMsgFormDLL As String
 
                 iffErrorMsgFormName = ConfigurationMgr.GetStationConfigSetting( _
                     ERROR_MESSAGE_FORM_NAME, _
                     ERROR_MESSAGE_FORM_DLL)
-                iffErrorMsgForm = ConfigurationMgr.GetStationConfigSetting(ERROR_MESSAGE_FORM_DLL)
+                iffErrorMsgFormDLL = ConfigurationMgr.GetStationConfigSetting(ERROR_MESSAGE_FORM_DLL)
 
 
                 ' Both settings must be non-empty; a Nothing setting throws here and is caught,
                 ' giving the default window.
                 If iffErrorMsgFormName.Length > 0 AndAlso _
-                    iffErrorMsgForm.Length > 0 Then
+                    iffErrorMsgFormDLL.Length > 0 Then
                     'Ok, lets reflect the DLL, get the class and create
                     'an instance.
                     Dim iffEWF As ffInterfaces.IFFErrorMessageForm
-                    iffEWF = m_Instance.ReflectClass(iffErrorMsgForm, iffErrorMsgFormName)
+                    iffEWF = m_Instance.ReflectClass(iffErrorMsgFormDLL, iffErrorMsgFormName)
                     If iffEWF IsNot Nothing Then
                         m_Instance.m_ErrorMessageForm = iffEWF
                     Else
